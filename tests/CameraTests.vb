@@ -1,0 +1,84 @@
+Public Class CameraTests
+    ' A 320x240 PNG of one colour, the camera's picture.
+    Private Function CameraPng(folder As String) As String
+        Dim file = Path.Combine(folder, "camera.png")
+        Using picture As New Bitmap(320, 240)
+            Graphics.FromImage(picture).Clear(Color.FromArgb(200, 40, 90))
+            picture.Save(file, ImageFormat.Png)
+        End Using
+        Return file
+    End Function
+
+    ' Starts the IP camera stand-in on a free port and waits until it listens.
+    Private Function StartIpCamera() As String
+        Dim port = FreePort()
+        Dim picture = CameraPng(TempFolder())
+        Dim camera As New Threading.Thread(Sub() IpCamera.IpCamera.Main({port.ToString(), picture})) With {.IsBackground = True}
+        camera.Start()
+        Assert.True(WaitFor(Function()
+                                Try
+                                    Using New Net.Sockets.TcpClient("127.0.0.1", port)
+                                        Return True
+                                    End Using
+                                Catch ex As Net.Sockets.SocketException
+                                    Return False
+                                End Try
+                            End Function))
+        Return $"http://127.0.0.1:{port}/video"
+    End Function
+
+    Private Function FreePort() As Integer
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        FreePort = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        listener.Stop()
+    End Function
+
+    Private Function WaitForFrame(form As TakeAPicture) As AForge.Video.IVideoSource
+        Dim player = Find(Of VideoSourcePlayer)(form, "videoSourcePlayer")
+        Assert.True(WaitFor(Function() player.GetCurrentVideoFrame() IsNot Nothing))
+        Return player.VideoSource
+    End Function
+
+    ' Captures the playing frame and checks that the photo is the camera's picture.
+    Private Sub CaptureTheCamerasPicture(form As TakeAPicture)
+        Dim source = WaitForFrame(form)
+        Click(form, "BtnCapture")
+        Dim photo = CType(Find(Of PictureBox)(form, "PicBoxPhoto").Image, Bitmap)
+        Assert.Equal(New Size(320, 240), photo.Size)
+        Dim pixel = photo.GetPixel(160, 120)
+        Assert.InRange(pixel.R, 195, 205)
+        Assert.InRange(pixel.G, 35, 45)
+        Assert.InRange(pixel.B, 85, 95)
+        Assert.False(source.IsRunning)
+        Assert.True(Find(Of Button)(form, "BtnOk").Visible)
+    End Sub
+
+    <Fact>
+    Public Sub IpCameraCaptureTakesTheStreamedFrame()
+        Using form = ShowForm()
+            Find(Of TextBox)(form, "TxtIpOfCamera").Text = StartIpCamera()
+            Click(form, "BtnIpCamera")
+            CaptureTheCamerasPicture(form)
+        End Using
+    End Sub
+
+    ' Closing the form stops a playing stream; a URL where nothing listens just ends the stream.
+    <Fact>
+    Public Sub IpCameraStreamEnds()
+        Using form = ShowForm()
+            Find(Of TextBox)(form, "TxtIpOfCamera").Text = StartIpCamera()
+            Click(form, "BtnIpCamera")
+            Dim source = WaitForFrame(form)
+            form.Close()
+            Assert.False(source.IsRunning)
+        End Using
+        Using form = ShowForm()
+            Find(Of TextBox)(form, "TxtIpOfCamera").Text = $"http://127.0.0.1:{FreePort()}/video"
+            Click(form, "BtnIpCamera")
+            Dim source = Find(Of VideoSourcePlayer)(form, "videoSourcePlayer").VideoSource
+            Assert.True(WaitFor(Function() Not source.IsRunning))
+            Assert.True(form.Visible)
+        End Using
+    End Sub
+End Class
