@@ -81,4 +81,21 @@ Public Class CameraTests
             Assert.True(form.Visible)
         End Using
     End Sub
+
+    ' OK plays the chosen camera; Cancel leaves the player without a source.
+    <Fact>
+    Public Sub UsbWebcamCaptureTakesTheChosenCamerasFrame()
+        Environment.SetEnvironmentVariable("WEBCAM_DIR", Path.GetDirectoryName(CameraPng(TempFolder())))
+        Using form = ShowForm()
+            Answer(Nothing)
+            Click(form, "BtnCamaraUsb")
+            CaptureTheCamerasPicture(form)
+        End Using
+        Using form = ShowForm()
+            Answer(Nothing, False)
+            Click(form, "BtnCamaraUsb")
+            Assert.Null(Find(Of VideoSourcePlayer)(form, "videoSourcePlayer").VideoSource)
+            Assert.False(Find(Of Button)(form, "BtnCapture").Visible)
+        End Using
+    End Sub
 End Class
