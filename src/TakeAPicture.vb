@@ -108,7 +108,7 @@ Public Class TakeAPicture
         TblCamera.SelectTab(TabPhoto)
         DrawCrop(PicBoxPhoto)
         BtnCapture.Visible = False
-        BtnOk.Visible = True
+        BtnOk.Visible = PicBoxPhoto.Image IsNot Nothing
     End Sub
     Private Sub BtnCapture_Click(sender As Object, e As EventArgs) Handles BtnCapture.Click
         CapturePhoto()
@@ -202,7 +202,7 @@ Public Class TakeAPicture
             StrSafeFileName = openFileDialog.SafeFileName
             StrPathFileName = StrFullFileName.Replace(StrSafeFileName, "")
             LoadPhotoFile(StrPathFileName, StrSafeFileName, PicBoxPhoto)
-            BtnOk.Visible = True
+            BtnOk.Visible = PicBoxPhoto.Image IsNot Nothing
             TblCamera.SelectTab(TabPhoto)
             DrawCrop(PicBoxPhoto)
         End If
@@ -217,14 +217,16 @@ Public Class TakeAPicture
             ' throws, the box gets Nothing and shows no image.
             If File.Exists(StrPathFileName + StrFileName) Then
                 fileStream = New FileStream(StrPathFileName + StrFileName, FileMode.Open, FileAccess.Read)
-                PicBoxDefault.Image = Image.FromStream(fileStream)
+                PicBoxDefault.Image = New Bitmap(Image.FromStream(fileStream))
                 fileStream.Close()
             Else
                 fileStream = New FileStream(StrPathFileName + "NoPictureFound.png", FileMode.Open, FileAccess.Read)
-                PicBoxDefault.Image = Image.FromStream(fileStream)
+                PicBoxDefault.Image = New Bitmap(Image.FromStream(fileStream))
                 fileStream.Close()
             End If
         Catch ex As Exception
+        Finally
+            fileStream?.Close()
         End Try
         PicBox.Image = PicBoxDefault.Image
         PicBox.SizeMode = PictureBoxSizeMode.Zoom
@@ -371,9 +373,14 @@ Public Class TakeAPicture
             ' The fence position is rounded to whole pixels, and the size always comes from the
             ' configured crop size, not from the fence.
             Dim rect As New Rectangle(FenceRect.X, FenceRect.Y, GnIntCropWidth, GnIntcropHeight)
-            ' The image is resampled to the control's width and height, so the fence, kept in
-            ' control coordinates, indexes pixels of this copy directly.
-            Dim bmp As New Bitmap(PicBoxPhoto.Image, PicBoxPhoto.Width, PicBoxPhoto.Height)
+            ' The image is drawn into a copy of the control's size as Zoom shows it, scaled to fit
+            ' in shape and centred, so the fence, kept in control coordinates, indexes pixels of
+            ' this copy directly.
+            Dim bmp As New Bitmap(PicBoxPhoto.Width, PicBoxPhoto.Height)
+            Dim zoom As Single = Math.Min(PicBoxPhoto.Width / PicBoxPhoto.Image.Width, PicBoxPhoto.Height / PicBoxPhoto.Image.Height)
+            Using gz As Graphics = Graphics.FromImage(bmp)
+                gz.DrawImage(PicBoxPhoto.Image, (PicBoxPhoto.Width - zoom * PicBoxPhoto.Image.Width) / 2, (PicBoxPhoto.Height - zoom * PicBoxPhoto.Image.Height) / 2, zoom * PicBoxPhoto.Image.Width, zoom * PicBoxPhoto.Image.Height)
+            End Using
 
             ' The output is always GnIntCropWidth by GnIntcropHeight, whatever part of rect falls
             ' inside the source.
@@ -383,6 +390,8 @@ Public Class TakeAPicture
             g.PixelOffsetMode = System.Drawing.Drawing2D.PixelOffsetMode.HighQuality
             g.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
             g.DrawImage(bmp, 0, 0, rect, GraphicsUnit.Pixel)
+            g.Dispose()
+            bmp.Dispose()
             PicBoxPhoto.Image = BmpCropBitmap
         Catch ex As Exception
         End Try

@@ -63,7 +63,8 @@ Public Class CameraTests
         End Using
     End Sub
 
-    ' Closing the form stops a playing stream; a URL where nothing listens just ends the stream.
+    ' Closing the form stops a playing stream; a URL where nothing listens just ends the stream,
+    ' and a capture then offers no save.
     <Fact>
     Public Sub IpCameraStreamEnds()
         Using form = ShowForm()
@@ -79,6 +80,8 @@ Public Class CameraTests
             Dim source = Find(Of VideoSourcePlayer)(form, "videoSourcePlayer").VideoSource
             Assert.True(WaitFor(Function() Not source.IsRunning))
             Assert.True(form.Visible)
+            Click(form, "BtnCapture")
+            Assert.False(Find(Of Button)(form, "BtnOk").Visible)
         End Using
     End Sub
 

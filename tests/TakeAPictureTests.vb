@@ -23,6 +23,13 @@ Public Class TakeAPictureTests
             Assert.Equal(New Size(640, 480), Find(Of PictureBox)(form, "PicBoxPhoto").Image.Size)
             Assert.True(Find(Of Button)(form, "BtnOk").Visible)
         End Using
+        ' A file that is no image shows nothing and offers no save.
+        Using form = ShowForm()
+            Dim bad = Path.Combine(TempFolder(), "bad.png")
+            File.WriteAllText(bad, "no image")
+            LoadPhoto(form, bad)
+            Assert.False(Find(Of Button)(form, "BtnOk").Visible)
+        End Using
     End Sub
 
     <Fact>
@@ -33,6 +40,19 @@ Public Class TakeAPictureTests
                 Assert.Equal(New Size(340, 454), crop.Size)
                 Assert.Equal(ImageFormat.Png, crop.RawFormat)
                 AssertTakenAt(crop, 150, 13)
+            End Using
+        End Using
+        ' A photo of another shape is cropped as the box shows it: 320x960 shows as 160x480 at
+        ' x 240, so only the crop's columns 90 to 249 hold it.
+        Using form = ShowForm()
+            Dim tall = Path.Combine(TempFolder(), "tall.png")
+            Using photo As New Bitmap(320, 960)
+                Graphics.FromImage(photo).Clear(Color.Red)
+                photo.Save(tall, ImageFormat.Png)
+            End Using
+            LoadPhoto(form, tall)
+            Using crop As New Bitmap(SaveAs(form))
+                Assert.Equal({0, 255, 255, 0}, {80, 100, 240, 260}.Select(Function(x) CInt(crop.GetPixel(x, 100).A)))
             End Using
         End Using
     End Sub
