@@ -1,18 +1,8 @@
 Public Class CameraTests
-    ' A 320x240 PNG of one colour, the camera's picture.
-    Private Function CameraPng(folder As String) As String
-        Dim file = Path.Combine(folder, "camera.png")
-        Using picture As New Bitmap(320, 240)
-            Graphics.FromImage(picture).Clear(Color.FromArgb(200, 40, 90))
-            picture.Save(file, ImageFormat.Png)
-        End Using
-        Return file
-    End Function
-
     ' Starts the IP camera stand-in on a free port and waits until it listens.
     Private Function StartIpCamera() As String
         Dim port = FreePort()
-        Dim picture = CameraPng(TempFolder())
+        Dim picture = SolidPng(320, 240)
         Dim camera As New Threading.Thread(Sub() IpCamera.IpCamera.Main({port.ToString(), picture})) With {.IsBackground = True}
         camera.Start()
         Assert.True(WaitFor(Function()
@@ -88,7 +78,7 @@ Public Class CameraTests
     ' OK plays the chosen camera; Cancel leaves the player without a source.
     <Fact>
     Public Sub UsbWebcamCaptureTakesTheChosenCamerasFrame()
-        Environment.SetEnvironmentVariable("WEBCAM_DIR", Path.GetDirectoryName(CameraPng(TempFolder())))
+        Environment.SetEnvironmentVariable("WEBCAM_DIR", Path.GetDirectoryName(SolidPng(320, 240)))
         Using form = ShowForm()
             Answer(Nothing)
             Click(form, "BtnCamaraUsb")

@@ -59,6 +59,16 @@ Module FormDriver
         Return file
     End Function
 
+    ' A PNG of one colour, as the camera's picture is.
+    Function SolidPng(width As Integer, height As Integer) As String
+        Dim file = Path.Combine(TempFolder(), "solid.png")
+        Using picture As New Bitmap(width, height)
+            Graphics.FromImage(picture).Clear(Color.FromArgb(200, 40, 90))
+            picture.Save(file, ImageFormat.Png)
+        End Using
+        Return file
+    End Function
+
     Sub LoadPhoto(form As Form, file As String)
         Answer(file)
         Click(form, "BtnLoadFile")

@@ -45,12 +45,7 @@ Public Class TakeAPictureTests
         ' A photo of another shape is cropped as the box shows it: 320x960 shows as 160x480 at
         ' x 240, so only the crop's columns 90 to 249 hold it.
         Using form = ShowForm()
-            Dim tall = Path.Combine(TempFolder(), "tall.png")
-            Using photo As New Bitmap(320, 960)
-                Graphics.FromImage(photo).Clear(Color.Red)
-                photo.Save(tall, ImageFormat.Png)
-            End Using
-            LoadPhoto(form, tall)
+            LoadPhoto(form, SolidPng(320, 960))
             Using crop As New Bitmap(SaveAs(form))
                 Assert.Equal({0, 255, 255, 0}, {80, 100, 240, 260}.Select(Function(x) CInt(crop.GetPixel(x, 100).A)))
             End Using
