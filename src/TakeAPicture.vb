@@ -49,7 +49,7 @@ Public Class TakeAPicture
         TblCamera.SelectTab(TabPhoto)
     End Sub
 
-    Private Sub MainForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub TakeAPicture_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         CloseCurrentVideoSource()
     End Sub
 
