@@ -10,7 +10,7 @@ Imports AForge.Video
 ''' </summary>
 Public Class TakeAPicture
     Private stopWatch As Stopwatch = Nothing
-    Public GnGetVarsFromConfig = True
+    Public GnGetVarsFromConfig As Boolean = True
     Public GnPathPhoto As String = "C:\Work\Images\"
     Public GnFilePhoto As String = "TryPhoto"
     Public GnFileExtension As String = "Png"
@@ -116,7 +116,6 @@ Public Class TakeAPicture
     Private Sub BtnOk_Click(sender As Object, e As EventArgs) Handles BtnOk.Click
         'Saving photo to disk
         Dim StrFileName As String = ""
-        Dim exists As Boolean = False
         BtnOk.Visible = False
         GnLogExitSave = True
         ' Save2File wins over SaveDefault. A cancelled dialog leaves the name empty, so nothing is
