@@ -217,11 +217,9 @@ Public Class TakeAPicture
             If File.Exists(StrPathFileName + StrFileName) Then
                 fileStream = New FileStream(StrPathFileName + StrFileName, FileMode.Open, FileAccess.Read)
                 PicBoxDefault.Image = New Bitmap(Image.FromStream(fileStream))
-                fileStream.Close()
             Else
                 fileStream = New FileStream(StrPathFileName + "NoPictureFound.png", FileMode.Open, FileAccess.Read)
                 PicBoxDefault.Image = New Bitmap(Image.FromStream(fileStream))
-                fileStream.Close()
             End If
         Catch ex As Exception
         Finally
