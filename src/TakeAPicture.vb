@@ -375,8 +375,9 @@ Public Class TakeAPicture
             ' this copy directly.
             Dim bmp As New Bitmap(PicBoxPhoto.Width, PicBoxPhoto.Height)
             Dim zoom As Single = Math.Min(PicBoxPhoto.Width / PicBoxPhoto.Image.Width, PicBoxPhoto.Height / PicBoxPhoto.Image.Height)
+            Dim shown As New SizeF(zoom * PicBoxPhoto.Image.Width, zoom * PicBoxPhoto.Image.Height)
             Using gz As Graphics = Graphics.FromImage(bmp)
-                gz.DrawImage(PicBoxPhoto.Image, (PicBoxPhoto.Width - zoom * PicBoxPhoto.Image.Width) / 2, (PicBoxPhoto.Height - zoom * PicBoxPhoto.Image.Height) / 2, zoom * PicBoxPhoto.Image.Width, zoom * PicBoxPhoto.Image.Height)
+                gz.DrawImage(PicBoxPhoto.Image, (PicBoxPhoto.Width - shown.Width) / 2, (PicBoxPhoto.Height - shown.Height) / 2, shown.Width, shown.Height)
             End Using
 
             ' The output is always GnIntCropWidth by GnIntcropHeight, whatever part of rect falls
